@@ -61,4 +61,20 @@ Public Class LockInfoTests
         Assert.Equal(4040, LockInfo.Port)
         Assert.Equal("tcp://127.0.0.1:4040/ActiveLock.rem", LockInfo.URL)
     End Sub
+
+    <Fact>
+    Public Sub RequestCrossesTheWire()
+        Dim channel As New TcpChannel(New Hashtable() From {{"port", 20211}, {"bindTo", "127.0.0.1"}}, Nothing, Nothing)
+        ChannelServices.RegisterChannel(channel, False)
+        Try
+            RemotingConfiguration.RegisterWellKnownServiceType(GetType(LicenseServer.LicenseServer), LockInfo.URI, WellKnownObjectMode.Singleton)
+            Call New LockInfo().set_ip_and_port("127.0.0.1", 20211)
+            Dim server As iLicense = Activator.GetObject(GetType(iLicense), LockInfo.URL)
+            Dim info = Request()
+            Assert.Equal("Refused: " & info.ToString(), server.Validate(info))
+            Assert.False(server.Verify(info))
+        Finally
+            ChannelServices.UnregisterChannel(channel)
+        End Try
+    End Sub
 End Class
