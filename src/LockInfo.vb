@@ -10,18 +10,15 @@ Public Class LockInfo
     Private _RequestDate As Date
     Private _LastPoll As Date
     Public Const Channel As String = "tcp"
-    ''' <summary>
-    ''' The URL strings repeat this value as a literal, so changing URI alone leaves URL unchanged.
-    ''' </summary>
     Public Const URI As String = "ActiveLock.rem"
     Public Shared Port As Integer = 2020
-    Public Shared URL As String = "tcp://127.0.0.1:" & Port & "/" & "ActiveLock.rem"
+    Public Shared URL As String = Channel & "://127.0.0.1:" & Port & "/" & URI
     ''' <summary>
     ''' Although this is an instance method, it rewrites the Shared Port and URL for every LockInfo.
     ''' </summary>
     Public Sub set_ip_and_port(ByVal ip As String, ByVal port_i As Integer)
         Port = port_i
-        URL = "tcp://" & ip & ":" & port_i.ToString() & "/ActiveLock.rem"
+        URL = Channel & "://" & ip & ":" & port_i.ToString() & "/" & URI
     End Sub
     ''' <summary>
     ''' The file must have the server IP on line one and the port on line two. Later lines are
@@ -48,7 +45,7 @@ Public Class LockInfo
             Port = CType(sLine, Integer)
         End If
         m_reader.Close()
-        URL = "tcp://" & m_ip & ":" & Port & "/" & "ActiveLock.rem"
+        URL = Channel & "://" & m_ip & ":" & Port & "/" & URI
     End Sub
     Public ReadOnly Property UniqueID() As String
         Get
